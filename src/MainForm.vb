@@ -235,7 +235,8 @@ Public Class MainForm
         Dim attachList As List(Of String)
         attachList = file2List(dirPath & "\attachments")
         For i = 0 To attachList.Count - 1
-            Dim filePath = dirPath & "\files\" & attachList(i)
+            ' GDI+ (Mono) は \ 区切りのパスを開けないため、フルパスにしておく
+            Dim filePath = Path.GetFullPath(dirPath & "\files\" & attachList(i))
             If File.Exists(filePath) Then
                 If Path.GetExtension(filePath).ToLower = ".jpg" Or Path.GetExtension(filePath).ToLower = ".jpeg" Or Path.GetExtension(filePath).ToLower = ".png" Then
 
@@ -266,7 +267,7 @@ Public Class MainForm
                         If Not IsNothing(curReduced) Then
                             newItem.title = curReduced.title
                             newItem.caption = curReduced.caption
-                            Dim removedPart = "－－－－－－情報システム課からのお知らせ／ここまで－－－－－－－－－－－－" & vbCrLf
+                            Dim removedPart = "－－－－－－情報システム課からのお知らせ／ここまで－－－－－－－－－－－－" & Environment.NewLine
                             Dim tmpIdx = newItem.caption.IndexOf(removedPart)
                             If Not tmpIdx < 0 Then
                                 newItem.caption = newItem.caption.Substring(tmpIdx + removedPart.Length)
@@ -509,13 +510,13 @@ Public Class MainForm
         Await client.DisconnectAsync(True)
         writeLog("サーバーとの接続を切断しました。")
         connectedNow = False
+        nextFileDir()
         If latestCnt < fileList.Count Then
             latestCnt = fileList.Count
             If CBMoveToLatest.Checked Then
                 LBItems.SelectedIndex = 0
             End If
         End If
-        nextFileDir()
         Return CS_Clear
     End Function
 
