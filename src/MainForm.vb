@@ -440,9 +440,9 @@ Public Class MainForm
         rkey.SetValue("recentUser", TBUser.Text, RegistryValueKind.String)
         rkey.SetValue("recentWorkDir", TBWorkDir.Text, RegistryValueKind.String)
         rkey.SetValue("recentHtmlDest", TBHtmlDest.Text, RegistryValueKind.String)
-        rkey.SetValue("recentPort", Int(SEPort.Value), RegistryValueKind.DWord)
-        rkey.SetValue("recentSSLEnabled", CBSsl.Checked, RegistryValueKind.String)
-        rkey.SetValue("recentSTLSEnabled", CBStls.Checked, RegistryValueKind.String)
+        rkey.SetValue("recentPort", CInt(Int(SEPort.Value)), RegistryValueKind.DWord)
+        rkey.SetValue("recentSSLEnabled", CBSsl.Checked.ToString, RegistryValueKind.String)
+        rkey.SetValue("recentSTLSEnabled", CBStls.Checked.ToString, RegistryValueKind.String)
 
     End Sub
 

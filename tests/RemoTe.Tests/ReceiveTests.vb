@@ -44,7 +44,7 @@ Public Class ReceiveTests
         Assert.Equal(0, f.LBItems.SelectedIndex)
         Assert.StartsWith("天球写真 (tenq.jpg)", f.LBSbj.Text)
         Assert.True(f.WBView.Visible)
-        f.Dispose()
+        f.Close()
     End Sub
 
     <Fact>
@@ -57,7 +57,7 @@ Public Class ReceiveTests
             Assert.Contains("サーバーに接続しました。メール件数：0", f.TBLog.Text)
             f.BTDisconnect.PerformClick()
         Next
-        f.Dispose()
+        f.Close()
     End Sub
 
     <Fact>
@@ -72,7 +72,7 @@ Public Class ReceiveTests
         Assert.False(f.Timer1.Enabled)
         Assert.False(f.PNComError.Visible)
         Assert.Empty(Directory.GetDirectories(dir & "/work"))
-        f.Dispose()
+        f.Close()
     End Sub
 
     <Fact>
@@ -114,7 +114,7 @@ Public Class ReceiveTests
         f.BTDisconnect.PerformClick()
         Assert.False(f.Timer1.Enabled)
         Assert.True(f.GBSettings.Enabled)
-        f.Dispose()
+        f.Close()
     End Sub
 
     <Fact>
@@ -128,6 +128,6 @@ Public Class ReceiveTests
         f.LBItems.SelectedIndex = 0
         Assert.Contains("「配筋検査 第3工区」", f.LBItems.Items(0).ToString)
         Assert.Equal("配筋の写真です", f.TBMailBody.Text.Trim())
-        f.Dispose()
+        f.Close()
     End Sub
 End Class

@@ -23,6 +23,6 @@ Public Class StartTests
         Assert.True(f.CBStls.Checked)
         Assert.True(Directory.Exists(Path.GetTempPath & "AVTWORK"))
         Assert.Equal(11001, ie11Value())
-        f.Dispose()
+        f.Close()
     End Sub
 End Class
