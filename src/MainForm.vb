@@ -69,6 +69,7 @@ Public Class MainForm
         If Boolean.TryParse(rkey.GetValue("recentSTLSEnabled", "").ToString, sslEnabled) Then
             CBStls.Checked = sslEnabled
         End If
+        rkey.Close()
     End Sub
 
     Private Sub writeLog(str As String)
@@ -98,9 +99,9 @@ Public Class MainForm
                 End If
                 Dim attName As String = Path.GetFileName(part.FileName)
                 attStr = attStr & attName & vbCrLf
-                Dim fs As FileStream = File.Create(myDir & "\files\" & attName)
-                part.Content.DecodeTo(fs)
-                fs.Close()
+                Using fs As FileStream = File.Create(myDir & "\files\" & attName)
+                    part.Content.DecodeTo(fs)
+                End Using
             Else
             End If
         Next
@@ -233,6 +234,10 @@ Public Class MainForm
 
     Private Sub putDir(ByVal dirPath As String)
         Dim attachList As List(Of String)
+        ' 受信が途中で失敗したフォルダには attachments がないため、飛ばす
+        If Not File.Exists(dirPath & "\attachments") Then
+            Return
+        End If
         attachList = file2List(dirPath & "\attachments")
         For i = 0 To attachList.Count - 1
             ' GDI+ (Mono) は \ 区切りのパスを開けないため、フルパスにしておく
@@ -443,6 +448,7 @@ Public Class MainForm
         rkey.SetValue("recentPort", CInt(Int(SEPort.Value)), RegistryValueKind.DWord)
         rkey.SetValue("recentSSLEnabled", CBSsl.Checked.ToString, RegistryValueKind.String)
         rkey.SetValue("recentSTLSEnabled", CBStls.Checked.ToString, RegistryValueKind.String)
+        rkey.Close()
 
     End Sub
 
@@ -484,10 +490,12 @@ Public Class MainForm
             Await client.AuthenticateAsync(TBUser.Text, TBPassword.Text)
         Catch ex As AuthenticationException
             writeLog("サーバーに接続できませんでした：認証に失敗しました。")
+            client.Dispose()
             connectedNow = False
             Return CS_Error
         Catch ex As Exception
             writeLog("サーバーに接続できませんでした：" & ex.Message)
+            client.Dispose()
             connectedNow = False
             Return CS_Error
         End Try
@@ -508,6 +516,7 @@ Public Class MainForm
             End Try
         Next
         Await client.DisconnectAsync(True)
+        client.Dispose()
         writeLog("サーバーとの接続を切断しました。")
         connectedNow = False
         nextFileDir()

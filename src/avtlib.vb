@@ -61,16 +61,16 @@ Module avtlib
     Public Function SavePPPL(ByVal title As String, ByVal srcPath As String, ByVal destPath As String) As Boolean
         SavePPPL = False
         '出力ファイルを開く
-        Dim fsDest As New System.IO.FileStream(destPath,
+        Using fsDest As New System.IO.FileStream(destPath,
                                     IO.FileMode.Create, IO.FileAccess.Write)
-        ' The resource pieces wrap the title and the image data, so they must be written in this
-        ' order.
-        writeText(fsDest, My.Resources.PPPL_1)
-        writeText(fsDest, title)
-        writeText(fsDest, My.Resources.PPPL_2)
-        writeText(fsDest, TQBin2Base64(srcPath))
-        writeText(fsDest, My.Resources.PPPL_3)
-        fsDest.Close()
+            ' The resource pieces wrap the title and the image data, so they must be written in this
+            ' order.
+            writeText(fsDest, My.Resources.PPPL_1)
+            writeText(fsDest, title)
+            writeText(fsDest, My.Resources.PPPL_2)
+            writeText(fsDest, TQBin2Base64(srcPath))
+            writeText(fsDest, My.Resources.PPPL_3)
+        End Using
         Return True
     End Function
 
@@ -99,6 +99,7 @@ Module avtlib
     Public Sub testImgProperty(ByVal path As String)
         Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(path)
         MsgBox(img.Width & "x" & img.Height & " ")
+        img.Dispose()
     End Sub
     Public Function pictureSize(ByVal path As String) As Point
         Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(path)

@@ -48,6 +48,20 @@ Public Class ReceiveTests
     End Sub
 
     <Fact>
+    Public Sub folderLeftByAFailedMailIsPassedOver()
+        Dim f = openForm()
+        Dim dir = setUpReceive(f)
+        ' 保存が途中で失敗したメールのフォルダ (attachments がない)
+        Directory.CreateDirectory(dir & "/work/0/files")
+        putMail("現場写真", "本文", makeImage(dir, "photo1.jpg", 800, 600))
+        runCheck(f, AddressOf f.Button2.PerformClick)
+        Assert.Contains("...メールは正常に処理されました。", f.TBLog.Text)
+        Assert.Equal(1, f.LBItems.Items.Count)
+        Assert.True(f.PNConnected.Visible)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub stlsAndPlainConnectionsReachTheServer()
         Dim f = openForm()
         setUpReceive(f, PORT_PLAIN)
