@@ -156,7 +156,7 @@ Public Class MainForm
         Dim itemPath As String = tmpItem.filePath
         LBSbj.Text = tmpItem.title & " (" & Path.GetFileName(tmpItem.filePath) & ") " & tmpItem.recvAt.ToString("M/d HH:mm") & " by " & tmpItem.mailSender
         TBMailBody.Text = tmpItem.caption
-        If tmpItem.type = 2 Then
+        If tmpItem.type = avtlib.TYPE_TENQ Then
             WBView.Visible = True
             PBView.Visible = False
             ' このハンドラは何を選択していても走るため、
@@ -286,10 +286,10 @@ Public Class MainForm
 
                     Dim picSize = avtlib.pictureSize(newItem.filePath)
                     If picSize.Y * 2 = picSize.X And picSize.X >= 1024 Then
-                        newItem.type = 2
+                        newItem.type = avtlib.TYPE_TENQ
                         newItem.listLabel = "[天球]" & newItem.listLabel
                     Else
-                        newItem.type = 1
+                        newItem.type = avtlib.TYPE_PICTURE
                         newItem.listLabel = "[写真]" & newItem.listLabel
                     End If
                     fileList.Add(newItem)
@@ -386,7 +386,7 @@ Public Class MainForm
         bufList.Add("            " & avtlib.sanitizeForHtml(tmpItem.title & " (" & Path.GetFileName(tmpItem.filePath) & ") " & tmpItem.recvAt.ToString("M/d HH:mm") & " by " & tmpItem.mailSender))
         bufList.Add("            </div>")
         bufList.Add("            <div class=""LAYOUT contents"">")
-        If tmpItem.type = 2 Then
+        If tmpItem.type = avtlib.TYPE_TENQ Then
             avtlib.SavePPPL(Path.GetFileName(tmpItem.filePath), tmpItem.filePath, destDir & "\" & Path.GetFileName(tmpItem.filePath) & ".html")
             bufList.Add("                <div class=""LAYOUT avtContents"">")
             bufList.Add("                    <iframe title=""mainItem"" name=""mainItem"" src=""" & Path.GetFileName(tmpItem.filePath) & ".html""></iframe>")
