@@ -419,7 +419,6 @@ Public Class MainForm
 
     Private Sub createCssFile(ByVal destDir As String)
         Directory.CreateDirectory(destDir & "\files")
-        Dim bufList As New List(Of String)
         Dim destFile = New StreamWriter(destDir & "\files\avtrel.css")
         destFile.Write(My.Resources.avtrelCss)
         destFile.Close()

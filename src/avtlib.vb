@@ -86,7 +86,7 @@ Module avtlib
         ' string.
         ReDim data(CInt(fs.Length - 1))
 
-        Dim rSize As Long = fs.Read(data, 0, CInt(fs.Length))
+        fs.Read(data, 0, CInt(fs.Length))
 
         fs.Close()
         Return System.Convert.ToBase64String(data)
